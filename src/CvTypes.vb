@@ -37,6 +37,17 @@ Public Class CvTypes
 
     Public Shared ReadOnly CV_HAAR_FEATURE_MAX As Integer = 3
 
+    Public Shared ReadOnly CV_HIST_ARRAY As Integer = 0
+
+    ''' <summary>
+    ''' The head of the native structure, as far as bins. The rest is not read.
+    ''' </summary>
+    <System.Runtime.InteropServices.StructLayout(System.Runtime.InteropServices.LayoutKind.Sequential)> _
+    Public Structure CvHistogram
+        Public type As Integer
+        Public bins As IntPtr
+    End Structure
+
     ''' <summary>
     ''' Fields must keep this order to match the native layout. Pack:=4 puts the Double at a 4-byte
     ''' boundary rather than 8.

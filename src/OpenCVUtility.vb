@@ -2,7 +2,7 @@ Option Strict On
 
 Imports System
 Imports System.Runtime.InteropServices
-Imports CxTypes
+Imports Histogram.CxTypes
 Imports System.Drawing
 
 Public Module OpenCVUtility
