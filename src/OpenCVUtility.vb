@@ -290,8 +290,8 @@ Public Module OpenCVUtility
             ' padding.
             For i = 0 To bmpSize.height - 1
                 CopyMemory(ipl_s, bmp_s, bmpSize.width * 3)
-                bmp_s = CType(bmp_s.ToInt32() + bmpdata.Stride, IntPtr)
-                ipl_s = CType(ipl_s.ToInt32() + Me.mIplImage.widthStep, IntPtr)
+                bmp_s = CType(bmp_s.ToInt64() + bmpdata.Stride, IntPtr)
+                ipl_s = CType(ipl_s.ToInt64() + Me.mIplImage.widthStep, IntPtr)
             Next i
 
             Bmp.UnlockBits(bmpdata)
