@@ -191,8 +191,10 @@ Public Class Frm_Image
             Exit Sub
         End If
         ' A zero-sized bitmap cannot be created, hence the check above. The bitmap follows the
-        ' current client size.
+        ' current client size, and the one it replaces is disposed.
+        Dim OldImage As Image = mHistForm.Pic_Hist.Image
         mHistForm.Pic_Hist.Image = New Bitmap(PicW, PicH)
+        If OldImage IsNot Nothing Then OldImage.Dispose()
 
         ' Oðú»
         Dim Grp As Graphics = Graphics.FromImage(mHistForm.Pic_Hist.Image)

@@ -68,8 +68,11 @@ Public Class FormTests
 
     <Fact>
     Public Sub ResizingTheHistogramWindowRedrawsItAtTheNewSize()
+        Dim Old As Image = mHistForm.Pic_Hist.Image
         mHistForm.ClientSize = New Size(320, 100)
         Assert.Equal(New Size(320, 100), mHistForm.Pic_Hist.Image.Size)
+        ' The replaced bitmap is disposed, so its size can no longer be read.
+        Assert.Throws(Of ArgumentException)(Function() Old.Width)
         Assert.Equal(100, Bars().Max())
         ' A window with no room is left undrawn.
         mHistForm.ClientSize = New Size(320, 0)
