@@ -51,7 +51,7 @@ Public Module OpenCVUtility
         ' cv100.dll の格納ディレクトリを捜す。
         Try
             ' An empty path makes FileInfo throw, and the Catch turns that into an empty result.
-            Dim DllPath As String = GetDLLPath("cv100.dll")
+            Dim DllPath As String = GetDLLPath(DLLFile.Cv)
             Dim DirPath As String
             Dim file As System.IO.FileInfo = New System.IO.FileInfo(DllPath)
             ' Returns the parent of the folder holding cv100.dll, one level above it.
